@@ -125,13 +125,13 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Returns the text before the first backslash, trimmed, or the whole trimmed string if there
-    ''' is none. For example, "EDDF\Jetways\jetway.cfg" gives "EDDF", so every jetway under one
-    ''' top-level folder shares "EDDF\Sound".
+    ''' Returns the text before the first directory separator of this machine (Path.DirectorySeparatorChar),
+    ''' trimmed, or the whole trimmed string if there is none. For example, "EDDF\Jetways\jetway.cfg" gives
+    ''' "EDDF" on Windows, so every jetway under one top-level folder shares "EDDF\Sound".
     ''' </summary>
     Public Function SplitString(ByVal MyString) As Object
         Dim SeperatorPosition As Integer = 0
-        SeperatorPosition = InStr(1, MyString, "\")
+        SeperatorPosition = InStr(1, MyString, Path.DirectorySeparatorChar)
 
         If SeperatorPosition <> 0 Then MyString = Strings.Left(MyString, SeperatorPosition - 1)
         SplitString = Trim(MyString)
