@@ -24,7 +24,7 @@ Public Class Form1
         ' no leading separator. For example, "C:\SODE\EDDF\jetway.cfg" becomes "EDDF\jetway.cfg".
         sPath = SodePath
         ' Letztes Zeichen prüfen
-        If Not sPath.EndsWith("\") Then
+        If sPath <> "" AndAlso Not sPath.EndsWith("\") Then
             sPath &= "\"
         End If
 
@@ -63,7 +63,7 @@ Public Class Form1
             ' before each scan.
             MissingCount = 0
             For Each sFile In My.Computer.FileSystem.GetFiles(sPath, FileIO.SearchOption.SearchAllSubDirectories, "jetway.cfg")
-                If Not InStr(sPath, "static") Then
+                If InStr(sFile, "static") = 0 Then
                     ToolStripStatusLabel1.Text = "...reading Jetway.cfg's"
                     Dim LvItem As New ListViewItem(sFile.Substring(sPath.Length))
                     Dim SoundFolder As String = SplitString(sFile.Substring(sPath.Length)) & "\Sound"
@@ -167,7 +167,7 @@ Public Class Form1
             Me.Controls.Add(LvJetway)
 
             For Each sFile In My.Computer.FileSystem.GetFiles(sPath, FileIO.SearchOption.SearchAllSubDirectories, "jetway.cfg")
-                If Not InStr(sPath, "static") Then
+                If InStr(sFile, "static") = 0 Then
                     ToolStripStatusLabel1.Text = "...reading Jetway.cfg's"
                     Dim LvItem As New ListViewItem(sFile.Substring(sPath.Length))
                     Dim SoundFolder As String = SplitString(sFile.Substring(sPath.Length)) & "\Sound"
@@ -233,7 +233,7 @@ Public Class Form1
             Me.Controls.Add(LvJetway)
 
             For Each sFile In My.Computer.FileSystem.GetFiles(sPath, FileIO.SearchOption.SearchAllSubDirectories, "jetway.cfg")
-                If Not InStr(sPath, "static") Then
+                If InStr(sFile, "static") = 0 Then
                     ToolStripStatusLabel1.Text = "...reading Jetway.cfg's"
                     Dim LvItem As New ListViewItem(sFile.Substring(sPath.Length))
                     Dim SoundFolder As String = SplitString(sFile.Substring(sPath.Length)) & "\Sound"

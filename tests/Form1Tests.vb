@@ -11,13 +11,16 @@ Public Class Form1Tests
     Private Fenster As Form1
 
     ' EDDF has all three; EDDM has none ([Sound] only with Loop); KJFK has an empty Sound folder.
+    ' EDDF's static jetway.cfg is never listed.
     Public Sub New()
         Directory.CreateDirectory(Path.Combine(Sode, "EDDF", "Sound"))
         Directory.CreateDirectory(Path.Combine(Sode, "EDDF", "Jetways"))
+        Directory.CreateDirectory(Path.Combine(Sode, "EDDF", "static"))
         Directory.CreateDirectory(Path.Combine(Sode, "EDDM", "Jetways"))
         Directory.CreateDirectory(Path.Combine(Sode, "KJFK", "Sound"))
         File.WriteAllText(Path.Combine(Sode, "EDDF", "Sound", "jetway.wav"), "EDDF")
         File.WriteAllText(Path.Combine(Sode, "EDDF", "Jetways", "jetway.cfg"), "[Sound]" & vbLf & "filename=jetway.wav" & vbLf)
+        File.WriteAllText(Path.Combine(Sode, "EDDF", "static", "jetway.cfg"), "")
         File.WriteAllText(Path.Combine(Sode, "EDDM", "Jetways", "jetway.cfg"), "[Sound]" & vbLf & "Loop=False" & vbLf)
         File.WriteAllText(Path.Combine(Sode, "KJFK", "jetway.cfg"), "[Sound]" & vbLf & "filename=jetway.wav" & vbLf)
     End Sub
@@ -70,15 +73,17 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub Start_MissingFolder_ShowsMessageAndCloses()
-        Dim Meldung As String = Nothing
-        Antworten("ERROR", Sub(Dialog)
-                               Meldung = Dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog)
-                               Dialog.Close()
-                           End Sub, Sub() Starten(Path.Combine(Sode, "missing")))
-        Assert.Equal("Set 'SODE\SIMOBJECTS' Path first in SodeJetwaySound.ini!", Meldung)
-        Assert.Equal("Sode Jetway Sound v1.0", Fenster.Text)
-        Assert.True(Fenster.IsDisposed)
+    Public Sub Start_MissingOrEmptyFolder_ShowsMessageAndCloses()
+        For Each SodePath As String In {Path.Combine(Sode, "missing"), ""}
+            Dim Meldung As String = Nothing
+            Antworten("ERROR", Sub(Dialog)
+                                   Meldung = Dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Dialog)
+                                   Dialog.Close()
+                               End Sub, Sub() Starten(SodePath))
+            Assert.Equal("Set 'SODE\SIMOBJECTS' Path first in SodeJetwaySound.ini!", Meldung)
+            Assert.Equal("Sode Jetway Sound v1.0", Fenster.Text)
+            Assert.True(Fenster.IsDisposed)
+        Next
     End Sub
 
     <Fact>
