@@ -82,8 +82,7 @@ Public Class Form1
                         MySoundFolder = "No"
                         MySoundFile = "No"
                     End If
-                    Dim jetwayFilePfad As String = sFile
-                    Dim cfg As New INIDatei(jetwayFilePfad)
+                    Dim cfg As New INIDatei(sFile)
                     ' The sound entry counts as present only when [Sound] filename is non-empty.
                     ' Other keys in that section are not checked.
                     Dim filename = cfg.WertLesen("Sound", "filename", "", 1024)
@@ -174,8 +173,7 @@ Public Class Form1
                     SoundFile = SodePath & "\" & SoundFolder & "\"
                     If Directory.Exists(SodePath & "\" & SoundFolder) Then
                         MySoundFolder = "Yes"
-                        Dim FullPath = SodePath & "\" & SoundFolder & "\"
-                        myCount = My.Computer.FileSystem.GetFiles(FullPath, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
+                        myCount = My.Computer.FileSystem.GetFiles(SoundFile, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
                         If myCount <> 0 Then
                             MySoundFile = "Yes"
                         Else
@@ -186,8 +184,7 @@ Public Class Form1
                         MySoundFile = "No"
                     End If
 
-                    Dim jetwayFilePfad As String = sFile
-                    Dim cfg As New INIDatei(jetwayFilePfad)
+                    Dim cfg As New INIDatei(sFile)
                     Dim filename = cfg.WertLesen("Sound", "filename", "", 1024)
                     If filename <> "" Then
                         MyCFGSetting = "Yes"
@@ -240,8 +237,7 @@ Public Class Form1
                     SoundFile = SodePath & "\" & SoundFolder & "\"
                     If Directory.Exists(SodePath & "\" & SoundFolder) Then
                         MySoundFolder = "Yes"
-                        Dim SoundPath = SodePath & "\" & SoundFolder & "\"
-                        myCount = My.Computer.FileSystem.GetFiles(SoundPath, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
+                        myCount = My.Computer.FileSystem.GetFiles(SoundFile, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
                         If myCount <> 0 Then
                             MySoundFile = "Yes"
                         Else
@@ -253,8 +249,7 @@ Public Class Form1
                         MissingCount += 1
                     End If
 
-                    Dim jetwayFilePfad As String = sFile
-                    Dim cfg As New INIDatei(jetwayFilePfad)
+                    Dim cfg As New INIDatei(sFile)
                     Dim filename = cfg.WertLesen("Sound", "filename", "", 1024)
                     If filename <> "" Then
                         MyCFGSetting = "Yes"
