@@ -12,7 +12,7 @@ Public Class Form1
     Public myCount As Integer = 0
     Public FullPath As String = ""
     Public MyCFGSetting As String = ""
-    Public SoundFile As String = ""
+    Public SoundFolderPath As String = ""
     Public MissingCount As Integer = 0
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -67,12 +67,12 @@ Public Class Form1
                     ToolStripStatusLabel1.Text = "...reading Jetway.cfg's"
                     Dim LvItem As New ListViewItem(sFile.Substring(sPath.Length))
                     Dim SoundFolder As String = SplitString(sFile.Substring(sPath.Length)) & "\Sound"
-                    SoundFile = SodePath & "\" & SoundFolder & "\"
+                    SoundFolderPath = SodePath & "\" & SoundFolder & "\"
                     If Directory.Exists(SodePath & "\" & SoundFolder) Then
                         MySoundFolder = "Yes"
                         ' Any .wav directly in the Sound folder counts as "Yes". Its name is not
                         ' compared with the filename set in jetway.cfg.
-                        myCount = My.Computer.FileSystem.GetFiles(SoundFile, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
+                        myCount = My.Computer.FileSystem.GetFiles(SoundFolderPath, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
                         If myCount <> 0 Then
                             MySoundFile = "Yes"
                         Else
@@ -104,7 +104,7 @@ Public Class Form1
                     LvItem.SubItems.Add(MySoundFolder)
                     LvItem.SubItems.Add(MySoundFile)
                     LvItem.SubItems.Add(MyCFGSetting)
-                    LvItem.SubItems.Add(SoundFile)
+                    LvItem.SubItems.Add(SoundFolderPath)
                     LvJetway.Items.Add(LvItem)
                 End If
             Next
@@ -170,10 +170,10 @@ Public Class Form1
                     ToolStripStatusLabel1.Text = "...reading Jetway.cfg's"
                     Dim LvItem As New ListViewItem(sFile.Substring(sPath.Length))
                     Dim SoundFolder As String = SplitString(sFile.Substring(sPath.Length)) & "\Sound"
-                    SoundFile = SodePath & "\" & SoundFolder & "\"
+                    SoundFolderPath = SodePath & "\" & SoundFolder & "\"
                     If Directory.Exists(SodePath & "\" & SoundFolder) Then
                         MySoundFolder = "Yes"
-                        myCount = My.Computer.FileSystem.GetFiles(SoundFile, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
+                        myCount = My.Computer.FileSystem.GetFiles(SoundFolderPath, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
                         If myCount <> 0 Then
                             MySoundFile = "Yes"
                         Else
@@ -199,7 +199,7 @@ Public Class Form1
                         LvItem.SubItems.Add(MySoundFolder)
                         LvItem.SubItems.Add(MySoundFile)
                         LvItem.SubItems.Add(MyCFGSetting)
-                        LvItem.SubItems.Add(SoundFile)
+                        LvItem.SubItems.Add(SoundFolderPath)
                         LvJetway.Items.Add(LvItem)
                         MissingCount += 1
                     End If
@@ -234,10 +234,10 @@ Public Class Form1
                     ToolStripStatusLabel1.Text = "...reading Jetway.cfg's"
                     Dim LvItem As New ListViewItem(sFile.Substring(sPath.Length))
                     Dim SoundFolder As String = SplitString(sFile.Substring(sPath.Length)) & "\Sound"
-                    SoundFile = SodePath & "\" & SoundFolder & "\"
+                    SoundFolderPath = SodePath & "\" & SoundFolder & "\"
                     If Directory.Exists(SodePath & "\" & SoundFolder) Then
                         MySoundFolder = "Yes"
-                        myCount = My.Computer.FileSystem.GetFiles(SoundFile, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
+                        myCount = My.Computer.FileSystem.GetFiles(SoundFolderPath, FileIO.SearchOption.SearchTopLevelOnly, "*.wav").Count
                         If myCount <> 0 Then
                             MySoundFile = "Yes"
                         Else
@@ -265,7 +265,7 @@ Public Class Form1
                     LvItem.SubItems.Add(MySoundFolder)
                     LvItem.SubItems.Add(MySoundFile)
                     LvItem.SubItems.Add(MyCFGSetting)
-                    LvItem.SubItems.Add(SoundFile)
+                    LvItem.SubItems.Add(SoundFolderPath)
                     LvJetway.Items.Add(LvItem)
                 End If
             Next
